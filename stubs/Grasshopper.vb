@@ -24,8 +24,6 @@ Namespace Grasshopper.Kernel
     Public Class GH_Param
         Public Name As String
         Public NickName As String
-        Public Description As String
-        Public Access As GH_ParamAccess
         Public DefaultValue As Object
         Public Data As Object
     End Class
@@ -162,8 +160,10 @@ Namespace Grasshopper.Kernel
                 _params = params
             End Sub
 
+            ' The stand-in keeps no description, and reads an input as a list when the host gives it one,
+            ' whatever its access.
             Private Sub Add(name As String, nickname As String, description As String, access As GH_ParamAccess, defaultValue As Object)
-                _params.Add(New GH_Param With {.Name = name, .NickName = nickname, .Description = description, .Access = access, .DefaultValue = defaultValue})
+                _params.Add(New GH_Param With {.Name = name, .NickName = nickname, .DefaultValue = defaultValue})
             End Sub
 
             Public Sub AddPlaneParameter(name As String, nickname As String, description As String, access As GH_ParamAccess, Optional defaultValue As Rhino.Geometry.Plane? = Nothing)
@@ -211,7 +211,7 @@ Namespace Grasshopper.Kernel
             End Sub
 
             Public Sub Register_GenericParam(name As String, nickname As String, description As String)
-                _params.Add(New GH_Param With {.Name = name, .NickName = nickname, .Description = description})
+                _params.Add(New GH_Param With {.Name = name, .NickName = nickname})
             End Sub
         End Class
     End Class

@@ -134,12 +134,6 @@ Namespace Rhino.Geometry
             Me.From = from
             Me.To = [to]
         End Sub
-
-        Public ReadOnly Property Length As Double
-            Get
-                Return From.DistanceTo([To])
-            End Get
-        End Property
     End Structure
 
     ''' <summary>An origin and three unit axes; New Plane with no arguments is all zeros.</summary>
@@ -476,11 +470,6 @@ Namespace Rhino.Geometry
     ''' <summary>Each face is three or four vertex indices.</summary>
     Public Class MeshFaceList
         Inherits List(Of Integer())
-
-        Public Function AddFace(a As Integer, b As Integer, c As Integer) As Integer
-            Add({a, b, c})
-            Return Count - 1
-        End Function
 
         Public Function AddFace(a As Integer, b As Integer, c As Integer, d As Integer) As Integer
             Add({a, b, c, d})
