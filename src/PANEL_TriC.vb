@@ -37,15 +37,16 @@ Public Class PANEL_TriC
         Dim Srf As Surface = Nothing
         Dim U As Integer = Nothing
         Dim V As Integer = Nothing
-        DA.GetData(0, Srf)
+        If Not DA.GetData(0, Srf) Then Return
         DA.GetData(1, U)
         DA.GetData(2, V)
         Dim us As Double, vs As Double
         Srf.GetSurfaceSize(us, vs)
         Dim Iu As Interval = New Interval(0, 1)
         Dim Iv As Interval = New Interval(0, 1)
-        ' Both domains are set to 0..1 so that i * u_sub lands exactly on the far edge when i = U,
-        ' whatever the incoming domain was.
+        ' Both domains of a copy are set to 0..1 so that i * u_sub lands exactly on the far edge
+        ' when i = U, whatever the incoming domain was. The upstream surface keeps its own.
+        Srf = Srf.DuplicateSurface()
         Srf.SetDomain(0, Iu)
         Srf.SetDomain(1, Iv)
         Dim SrfList As New List(Of NurbsSurface)

@@ -42,7 +42,7 @@ Public Class STRUCT_Hexagon
         Dim V As Integer = Nothing
         Dim A As Double = Nothing
         Dim T As Boolean = Nothing
-        DA.GetData(0, Srf)
+        If Not DA.GetData(0, Srf) Then Return
         DA.GetData(1, U)
         DA.GetData(2, V)
         DA.GetData(3, A)
@@ -52,6 +52,8 @@ Public Class STRUCT_Hexagon
         Dim Iu As Interval = New Interval(0, 1)
         Dim Iv As Interval = New Interval(0, 1)
         ' With both domains at 0..1, a grid index times u_sub or v_sub covers the whole surface.
+        ' They are set on a copy, so the upstream surface keeps its own.
+        Srf = Srf.DuplicateSurface()
         Srf.SetDomain(0, Iu)
         Srf.SetDomain(1, Iv)
         Dim Crv As New List(Of Line)
@@ -121,11 +123,14 @@ Public Class STRUCT_Hexagon
                     ' send lines in +U and +V, and points with remainder 1 send a diagonal.
                     Pt0 = Srf.PointAt(i * u_sub, j * v_sub)
                     If (i + j) Mod 3 = 0 Then
+                        ' No line ends at such a point on the first row or column, so it is
+                        ' recorded here; the others are reached by a diagonal.
+                        If i = 0 Or j = 0 Then Pts.Add(Pt0)
                         If i < U Then
                             Pt1 = Srf.PointAt((i + 1) * u_sub, j * v_sub)
                             Ln1 = New Line(Pt0, Pt1)
-                            ' Only the far end of each line is recorded as a node, so a point
-                            ' reached by several lines appears once per line.
+                            ' Otherwise only the far end of each line is recorded as a node, so a
+                            ' point reached by several lines appears once per line.
                             Pts.Add(Pt1)
                             Crv.Add(Ln1)
                         End If

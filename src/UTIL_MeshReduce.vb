@@ -55,13 +55,14 @@ Public Class UTIL_MeshReduce
         ' inputs hold data.
         Dim acc As Double = 100
         Dim norm As Boolean = True
-        DA.GetData(0, mesh)
+        If Not DA.GetData(0, mesh) Then Return
         DA.GetData(1, size)
         DA.GetData(2, distort)
         DA.GetData(3, acc)
         DA.GetData(4, norm)
-        ' CInt uses banker's rounding, so an accuracy of 4.5 becomes 4 and 5.5 becomes 6. The mesh
-        ' is reduced in place, and that same instance is sent to the output.
+        ' CInt uses banker's rounding, so an accuracy of 4.5 becomes 4 and 5.5 becomes 6. A copy of
+        ' the mesh is reduced and sent to the output, so the upstream mesh stays as it was.
+        mesh = mesh.DuplicateMesh()
         mesh.Reduce(size, distort, CInt(acc), norm)
         '/////////////////////////////////////////////////////////////////////
         DA.SetData(0, mesh)

@@ -76,6 +76,7 @@ Public Class form_Chart
                 MessageBox.Show("File saved to " & _filedialog)
             End If
         Catch ex As Exception
+            MessageBox.Show("File not saved: " & ex.Message)
         End Try
     End Sub
 
@@ -91,7 +92,7 @@ Public Class form_Chart
     End Sub
 
     Private Sub RefreshChart()
-        ' Any error leaves the chart as far as it got, with no message.
+        ' Any error leaves the chart as far as it got, and its message is shown.
         Try
             Dim _dt As DataTable
             Dim _SeriesType As SeriesChartType
@@ -218,7 +219,7 @@ Public Class form_Chart
             Chart_Grasshopper.DataBind()
             Chart_Grasshopper.Visible = True
         Catch ex As Exception
-
+            MessageBox.Show("Chart not drawn: " & ex.Message)
         End Try
     End Sub
 

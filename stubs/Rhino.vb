@@ -231,7 +231,13 @@ Namespace Rhino.Geometry
     End Structure
 
     Public MustInherit Class Surface
-        Protected ReadOnly Domains As Interval() = {New Interval(0, 1), New Interval(0, 1)}
+        Protected Domains As Interval() = {New Interval(0, 1), New Interval(0, 1)}
+
+        Public Function DuplicateSurface() As Surface
+            Dim copy As Surface = MemberwiseClone()
+            copy.Domains = Domains.ToArray
+            Return copy
+        End Function
 
         Public Function SetDomain(direction As Integer, domain As Interval) As Boolean
             Domains(direction) = domain
@@ -420,6 +426,13 @@ Namespace Rhino.Geometry
     Public Class Mesh
         Public ReadOnly Vertices As New MeshVertexList
         Public ReadOnly Faces As New MeshFaceList
+
+        Public Function DuplicateMesh() As Mesh
+            Dim copy As New Mesh
+            copy.Vertices.AddRange(Vertices)
+            copy.Faces.AddRange(Faces.Select(Function(f) f.ToArray))
+            Return copy
+        End Function
 
         ''' <summary>
         ''' Triangulates, then collapses the shortest edge to its midpoint until at most

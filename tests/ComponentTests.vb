@@ -43,6 +43,14 @@ Public Class ComponentTests
         Return mesh
     End Function
 
+    ''' <summary>Solves on a surface whose U domain runs 0 to 10, and tells whether it still does.</summary>
+    Private Shared Function KeepsTheInputDomain(component As GH_Component) As Boolean
+        Dim wide = NurbsSurface.CreateFromCorners(New Point3d(0, 0, 0), New Point3d(10, 0, 0), New Point3d(10, 5, 0), New Point3d(0, 5, 0))
+        wide.SetDomain(0, New Interval(0, 10))
+        Solve(component, wide, 2, 3)
+        Return wide.PointAt(10, 0).X = 10
+    End Function
+
     <Fact>
     Public Sub HostFindsAndCreatesTheEightComponents()
         Dim found = GetType(PANEL_TriC).Assembly.GetTypes.Where(Function(t) t.IsSubclassOf(GetType(GH_Component))).
@@ -83,6 +91,7 @@ Public Class ComponentTests
         Assert.Equal(2.5, first.PointAt(1, 1).X, 9)
         Assert.Equal(5 / 6, first.PointAt(1, 1).Y, 9)
         Assert.Empty(Items(Solve(New PANEL_TriC, Plate, 0, 3), 0))
+        Assert.True(KeepsTheInputDomain(New PANEL_TriC))
     End Sub
 
     <Fact>
@@ -95,13 +104,17 @@ Public Class ComponentTests
         Assert.Equal(0.75, first.To.Y, 9)
         Dim grid = Solve(New STRUCT_Hexagon, Plate, 2, 2, 0.3, True)
         Assert.Equal(6, Items(grid, 0).Count)
-        Assert.Equal(6, Items(grid, 1).Count)
+        Assert.Equal(7, Items(grid, 1).Count)
+        Assert.True(KeepsTheInputDomain(New STRUCT_Hexagon))
     End Sub
 
     <Fact>
     Public Sub MeshReduceStopsAtTheTargetAndLeavesSmallerMeshesAlone()
-        Dim reduced As Mesh = Solve(New UTIL_MeshReduce, Grid(10), 60).Outputs(0).Data
+        Dim input = Grid(10)
+        Dim reduced As Mesh = Solve(New UTIL_MeshReduce, input, 60).Outputs(0).Data
         Assert.InRange(reduced.Faces.Count, 1, 60)
+        ' The upstream mesh stays whole.
+        Assert.Equal(100, input.Faces.Count)
         Dim untouched As Mesh = Solve(New UTIL_MeshReduce, Grid(10)).Outputs(0).Data
         Assert.Equal(100, untouched.Faces.Count)
         Assert.Equal(4, untouched.Faces(0).Length)
