@@ -66,12 +66,10 @@ Public Class UTIL_SortDuplicateBreps
             'Get Branch Path
             If isDuplicate > 0 Then
                 Dim current_Path As New Grasshopper.Kernel.Data.GH_Path
-                Dim cow_path As Grasshopper.Kernel.Data.GH_Path
                 ' The branch path is {i}, the index of the group's first member. For example, if
                 ' items 0 and 2 match, branch {0} holds "0" and "2", and no {2} branch comes from
                 ' that pair.
-                cow_path = current_Path.AppendElement(i)
-                current_Path = cow_path
+                current_Path = current_Path.AppendElement(i)
                 For Each dup In duplicates
                     branchIndices.Add(CStr(dup), current_Path)
                 Next

@@ -64,11 +64,9 @@ Public Class UTIL_SortDuplicatePoints
             For i As Integer = 0 To dict.Values.Count - 1
                 Dim current_splits() As String = dict.Values(i).Split(","c)
                 Dim current_Path As New Grasshopper.Kernel.Data.GH_Path
-                Dim cow_path As Grasshopper.Kernel.Data.GH_Path
                 ' Branch i belongs to the i-th key in sorted order, so it lines up with the i-th
                 ' unique point below.
-                cow_path = current_Path.AppendElement(i)
-                current_Path = cow_path
+                current_Path = current_Path.AppendElement(i)
                 For Each c In current_splits
                     branchIndices.Add(c, current_Path)
                 Next

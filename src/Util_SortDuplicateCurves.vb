@@ -79,11 +79,9 @@ Public Class Util_SortDuplicateCurves
             'Get Branch Path
             If isDuplicate > 0 Then
                 Dim current_path As New Grasshopper.Kernel.Data.GH_Path
-                Dim cow_path As Grasshopper.Kernel.Data.GH_Path
                 ' The branch path is {i}, the index of the group's first member. Indices are
                 ' stored as strings.
-                cow_path = current_path.AppendElement(i)
-                current_path = cow_path
+                current_path = current_path.AppendElement(i)
                 For Each dup In duplicates
                     branchIndices.Add(CStr(dup), current_path)
                 Next
