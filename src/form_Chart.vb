@@ -69,11 +69,11 @@ Public Class form_Chart
     Private Sub Button_SaveChart_Click(sender As Object, e As EventArgs) Handles Button_SaveChart.Click
         Try
             Dim lunchboxdialogs As New clsFileDialogs
-            Dim _filedialog As String = lunchboxdialogs.SaveFile("Image", ".jpeg", "JPEG Image Format | *.jpeg")
+            Dim _filename As String = lunchboxdialogs.SaveFile("Image", ".jpeg", "JPEG Image Format | *.jpeg")
             ' Nothing means no file was chosen, and nothing is saved.
-            If _filedialog IsNot Nothing Then
-                Chart_Grasshopper.SaveImage(_filedialog, ImageFormat.Jpeg)
-                MessageBox.Show("File saved to " & _filedialog)
+            If _filename IsNot Nothing Then
+                Chart_Grasshopper.SaveImage(_filename, ImageFormat.Jpeg)
+                MessageBox.Show("File saved to " & _filename)
             End If
         Catch ex As Exception
             MessageBox.Show("File not saved: " & ex.Message)
@@ -94,14 +94,11 @@ Public Class form_Chart
     Private Sub RefreshChart()
         ' Any error leaves the chart as far as it got, and its message is shown.
         Try
-            Dim _dt As DataTable
             Dim _SeriesType As SeriesChartType
             ' This local shadows the public _theme field, so the field keeps the caller's string
             ' here.
             Dim _theme As ChartColorPalette
 
-
-            _dt = _datatable
 
             Chart_Grasshopper.Visible = True
 
@@ -110,7 +107,7 @@ Public Class form_Chart
             ' This runs on every combo change, so the old series must go first. Series(i) below
             ' relies on the collection starting empty so that the index matches the column.
             Chart_Grasshopper.Series.Clear()
-            Chart_Grasshopper.DataSource = _dt
+            Chart_Grasshopper.DataSource = _datatable
 
             'Change type from String to Enum
             If ComboBox_Type.SelectedItem = "Bar" Then
@@ -184,7 +181,7 @@ Public Class form_Chart
             ' the loop does not run and only the title is drawn.
             For i = 0 To _datatable.Columns.Count - 2
                 Chart_Grasshopper.Series.Add("Series" & i)
-                Chart_Grasshopper.Series(i).Name = _dt.Columns(i + 1).ToString
+                Chart_Grasshopper.Series(i).Name = _datatable.Columns(i + 1).ToString
                 Chart_Grasshopper.Series(i).ChartType = _SeriesType
                 Chart_Grasshopper.Series(i).BorderColor = Color.White
 
@@ -210,8 +207,8 @@ Public Class form_Chart
                 End If
 
                 Chart_Grasshopper.Series(i).BorderDashStyle = ChartDashStyle.Solid
-                Chart_Grasshopper.Series(i).XValueMember = _dt.Columns(0).ToString
-                Chart_Grasshopper.Series(i).YValueMembers = _dt.Columns(i + 1).ToString
+                Chart_Grasshopper.Series(i).XValueMember = _datatable.Columns(0).ToString
+                Chart_Grasshopper.Series(i).YValueMembers = _datatable.Columns(i + 1).ToString
             Next
 
             ' Binding reads XValueMember and YValueMembers, so it must come after every series is
