@@ -22,7 +22,6 @@ Namespace Grasshopper.Kernel
     ''' solve stored in an output: an item, a List(Of Object) for a list, or a DataTree.
     ''' </summary>
     Public Class GH_Param
-        Public Name As String
         Public NickName As String
         Public DefaultValue As Object
         Public Data As Object
@@ -85,7 +84,6 @@ Namespace Grasshopper.Kernel
     Public MustInherit Class GH_Component
         Public ReadOnly Property Name As String
         Public ReadOnly Property NickName As String
-        Public ReadOnly Property Description As String
         Public ReadOnly Property Category As String
         Public ReadOnly Property SubCategory As String
         Public ReadOnly Property Inputs As New List(Of GH_Param)
@@ -96,7 +94,6 @@ Namespace Grasshopper.Kernel
         Public Sub New(name As String, nickname As String, description As String, category As String, subCategory As String)
             Me.Name = name
             Me.NickName = nickname
-            Me.Description = description
             Me.Category = category
             Me.SubCategory = subCategory
             RegisterInputParams(New GH_InputParamManager(Inputs))
@@ -163,7 +160,7 @@ Namespace Grasshopper.Kernel
             ' The stand-in keeps no description, and reads an input as a list when the host gives it one,
             ' whatever its access.
             Private Sub Add(name As String, nickname As String, description As String, access As GH_ParamAccess, defaultValue As Object)
-                _params.Add(New GH_Param With {.Name = name, .NickName = nickname, .DefaultValue = defaultValue})
+                _params.Add(New GH_Param With {.NickName = nickname, .DefaultValue = defaultValue})
             End Sub
 
             Public Sub AddPlaneParameter(name As String, nickname As String, description As String, access As GH_ParamAccess, Optional defaultValue As Rhino.Geometry.Plane? = Nothing)
@@ -211,7 +208,7 @@ Namespace Grasshopper.Kernel
             End Sub
 
             Public Sub Register_GenericParam(name As String, nickname As String, description As String)
-                _params.Add(New GH_Param With {.Name = name, .NickName = nickname})
+                _params.Add(New GH_Param With {.NickName = nickname})
             End Sub
         End Class
     End Class
